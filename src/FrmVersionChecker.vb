@@ -33,7 +33,7 @@ Public Class FrmVersionChecker
     Private Sub MyIcon()
         IconDisplay = True
         LviExeDLL.Items.Clear()
-        AddExe((My.Application.Info.DirectoryPath & "\" & My.Application.Info.AssemblyName & ".exe").ToLower, Nothing)
+        AddExe(Path.Combine(My.Application.Info.DirectoryPath, My.Application.Info.AssemblyName & ".exe"), Nothing)
     End Sub
 
     ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
