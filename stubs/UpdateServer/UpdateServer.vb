@@ -82,13 +82,14 @@ Public Module UpdateServer
             Return "Refused"
         End If
         Dim key As String = form("key").Trim()
+        Dim value As String = form("value").Trim()
         Dim lines As New List(Of String)
         If File.Exists(list) Then lines.AddRange(File.ReadAllLines(list))
         Dim index As Integer = lines.FindIndex(Function(line) line.Split(ControlChars.Tab)(0).Trim().Equals(key, StringComparison.OrdinalIgnoreCase))
-        Dim entry As String = key & ControlChars.Tab & form("value").Trim()
+        Dim entry As String = key & ControlChars.Tab & value
         If index < 0 Then lines.Add(entry) Else lines(index) = entry
         File.WriteAllLines(list, lines)
-        Return "OK " & key & "=" & form("value").Trim()
+        Return "OK " & key & "=" & value
     End Function
 
 End Module

@@ -10,12 +10,6 @@ Public Class FolderCheckTests
         StartListingAll.ChkOk.Checked = True
     End Function
 
-    Private Shared Function Check(form As FrmVersionChecker, folder As String) As Dictionary(Of String, String)
-        form.TxtFolder.Text = folder
-        form.BtnVerif.PerformClick()
-        Return form.LviExeDLL.Items.Cast(Of ListViewItem).ToDictionary(Function(row) row.Text, Function(row) row.SubItems(5).Text)
-    End Function
-
     <Fact>
     Public Sub VerifierListsEachFolderAsAGroupWithEachFilesColumns()
         OnUi(Sub()

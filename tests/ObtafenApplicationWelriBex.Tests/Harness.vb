@@ -117,9 +117,15 @@ Friend Module Harness
 
     ' A fresh working folder, made the current one (the program reads ./RentevanVersions.txt), with the given list.
     Function WorkFolder(Optional list As String = Nothing) As String
-        Dim folder As String = Path.Combine(Path.GetTempPath(), "welribex-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(folder)
+        Dim folder As String = NewFolder("work", list)
         Environment.CurrentDirectory = folder
+        Return folder
+    End Function
+
+    ' A fresh temporary folder, holding the given reference list if any.
+    Private Function NewFolder(kind As String, Optional list As String = Nothing) As String
+        Dim folder As String = Path.Combine(Path.GetTempPath(), "welribex-" & kind & "-" & Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
         If list IsNot Nothing Then File.WriteAllText(Path.Combine(folder, "RentevanVersions.txt"), list)
         Return folder
     End Function
@@ -127,9 +133,7 @@ Friend Module Harness
     ' Starts the update-server stand-in on a free port with the given central list in the returned folder, and points
     ' the program's requests at it, as the http_proxy setting does.
     Function Serve(list As String) As String
-        Dim folder As String = Path.Combine(Path.GetTempPath(), "welribex-server-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(folder)
-        File.WriteAllText(Path.Combine(folder, "RentevanVersions.txt"), list)
+        Dim folder As String = NewFolder("server", list)
         Dim port As Integer = FreePort()
         Servers.Add(UpdateServer.Start(folder, port))
         WebRequest.DefaultWebProxy = New WebProxy("http://127.0.0.1:" & port)
@@ -148,6 +152,13 @@ Friend Module Harness
         probe.Stop()
     End Function
 
+    ' Vérifier on the folder: each row's name and check.
+    Function Check(form As FrmVersionChecker, folder As String) As Dictionary(Of String, String)
+        form.TxtFolder.Text = folder
+        form.BtnVerif.PerformClick()
+        Return form.LviExeDLL.Items.Cast(Of ListViewItem).ToDictionary(Function(row) row.Text, Function(row) row.SubItems(5).Text)
+    End Function
+
     ' A user's double click on the control.
     Sub DoubleClick(target As Control)
         GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, {EventArgs.Empty})
@@ -159,7 +170,7 @@ Friend Module Harness
                                                         "newer.dll" & vbTab & "1.9.0.0", "text.exe" & vbTab & "2.0b")
 
     Private Function MakeFixture() As String
-        Dim folder As String = Path.Combine(Path.GetTempPath(), "welribex-fixture-" & Guid.NewGuid().ToString("N"))
+        Dim folder As String = NewFolder("fixture")
         Directory.CreateDirectory(Path.Combine(folder, "sub"))
         WriteAssembly(folder, "equal.exe", "1.2.0.0")
         WriteAssembly(folder, "older.exe", "1.0.0.0")

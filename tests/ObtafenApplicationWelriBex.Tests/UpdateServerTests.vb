@@ -39,8 +39,7 @@ Public Class UpdateServerTests
                  Dim form As FrmVersionChecker = StartForm()
                  Assert.True(form.LblInternal.Visible)
                  form.ChkInconnus.Checked = True
-                 form.TxtFolder.Text = Fixture
-                 form.BtnVerif.PerformClick()
+                 Check(form, Fixture)
                  form.LviExeDLL.Items.Cast(Of ListViewItem).Single(Function(row) row.Text = "unknown.exe").Selected = True
                  DoubleClick(form.LviExeDLL)
                  Assert.Equal("Mettre à jour la version WEB ?", Said(0))
