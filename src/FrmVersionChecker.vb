@@ -40,7 +40,7 @@ Public Class FrmVersionChecker
     ' Fonction d'ajout d'une ligne d'un exe - ' Fonction d'ajout d'une ligne d'un exe - ' Fonction d'ajout d'une ligne d'un exe - ' 
     ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
     Private Sub AddExe(fn As String, lvg As ListViewGroup)
-        Dim i As Integer
+        Dim i As Integer = -1
         Dim txtinfo As String = ""
 
         Dim fname As String = Path.GetFileName(fn).ToLower
@@ -123,7 +123,7 @@ Public Class FrmVersionChecker
                             LviExeDLL.Items(i).SubItems.Add(TargetFrameworkAttribute.FrameworkDisplayName)
 
                             ' Get the is debug from Debug attribut
-                            Dim DebuggableAttribute As System.Diagnostics.DebuggableAttribute = MyCustomAttributes.OfType(Of System.Diagnostics.DebuggableAttribute).First
+                            Dim DebuggableAttribute As System.Diagnostics.DebuggableAttribute = MyCustomAttributes.OfType(Of System.Diagnostics.DebuggableAttribute).FirstOrDefault
                             If Not IsNothing(DebuggableAttribute) Then
                                 ISDebug = DebuggableAttribute.IsJITTrackingEnabled
                             Else
@@ -199,7 +199,7 @@ Public Class FrmVersionChecker
                 End If
             End If
         Catch ex As Exception
-            LviExeDLL.Items(i).SubItems.Add("Err:" & ex.Message)
+            If i >= 0 Then LviExeDLL.Items(i).SubItems.Add("Err:" & ex.Message)
         End Try
     End Sub
 
@@ -289,22 +289,22 @@ Public Class FrmVersionChecker
 
         Cursor.Current = Cursors.WaitCursor
         Try
-            Dim LeFichier As New StreamWriter("./RentevanVersions.txt", False)
-            For i = 0 To Tcom - 1
-                tab(i) = LviExeDLL.Items(i).Text.PadRight(100).ToLower & ControlChars.Tab & LviExeDLL.Items(i).SubItems(1).Text
-            Next
-            Array.Sort(tab)
-            Array.Reverse(tab)
-            For i = 0 To tab.Length - 1
-                If Not IsNothing(tab(i)) Then
-                    tabSplit = tab(i).Split(separator)
-                    If tabSplit(0) <> Last Then
-                        LeFichier.WriteLine(tabSplit(0).Trim & ControlChars.Tab & tabSplit(1).Trim)
-                        Last = tabSplit(0)
+            Using LeFichier As New StreamWriter("./RentevanVersions.txt", False)
+                For i = 0 To Tcom - 1
+                    tab(i) = LviExeDLL.Items(i).Text.PadRight(100).ToLower & ControlChars.Tab & LviExeDLL.Items(i).SubItems(1).Text
+                Next
+                Array.Sort(tab)
+                Array.Reverse(tab)
+                For i = 0 To tab.Length - 1
+                    If Not IsNothing(tab(i)) Then
+                        tabSplit = tab(i).Split(separator)
+                        If tabSplit(0) <> Last Then
+                            LeFichier.WriteLine(tabSplit(0).Trim & ControlChars.Tab & tabSplit(1).Trim)
+                            Last = tabSplit(0)
+                        End If
                     End If
-                End If
-            Next
-            LeFichier.Close()
+                Next
+            End Using
         Catch ex As Exception
             MsgBox("Sauvegarde impossible : " & ex.Message, MsgBoxStyle.Exclamation)
         End Try
@@ -324,22 +324,22 @@ Public Class FrmVersionChecker
             Try
                 Exe.Clear()
                 LblDateFile.Text = "Version actuelle :" & File.GetLastWriteTime("./RentevanVersions.txt").ToString("dd/MM/yyyy HH:mm:ss") & " "
-                Dim LeFichier As New StreamReader("./RentevanVersions.txt")
-                While LeFichier.EndOfStream = False
-                    RL = LeFichier.ReadLine
-                    If RL <> "" Then
-                        ts = RL.Split(separator)
-                        r0 = ts(0).Trim.ToLower
-                        r1 = ts(1).Trim
-                        Try
-                            Exe.Add(r0, r1)
-                        Catch ex As Exception
-                            Dbp &= "  " & ts(0) & "=" & ts(1) & "    " & ts(0) & "=" & Exe(r0) & vbNewLine
-                        End Try
-                    End If
+                Using LeFichier As New StreamReader("./RentevanVersions.txt")
+                    While LeFichier.EndOfStream = False
+                        RL = LeFichier.ReadLine
+                        If RL <> "" Then
+                            ts = RL.Split(separator)
+                            r0 = ts(0).Trim.ToLower
+                            r1 = ts(1).Trim
+                            Try
+                                Exe.Add(r0, r1)
+                            Catch ex As Exception
+                                Dbp &= "  " & ts(0) & "=" & ts(1) & "    " & ts(0) & "=" & Exe(r0) & vbNewLine
+                            End Try
+                        End If
 
-                End While
-                LeFichier.Close()
+                    End While
+                End Using
                 If Dbp <> "" Then MsgBox("Doubles définitions :" & vbNewLine & Dbp)
             Catch ex As Exception
                 MsgBox("Lecture impossible du fichier RentevanVersions.txt : " & ex.Message & vbNewLine & vbNewLine &
@@ -439,26 +439,26 @@ Public Class FrmVersionChecker
                 req.Method = "POST"
 
                 Dim mm As String = ((Now.Day * 100) + (Now.Month * 10) + Now.Year).ToString
-                Dim content As String = "key=" & sfn & "&value=" & f & "&secu=" & mm
+                Dim content As String = "key=" & WebUtility.UrlEncode(sfn) & "&value=" & WebUtility.UrlEncode(f) & "&secu=" & mm
                 Dim bin() As Byte = System.Text.Encoding.UTF8.GetBytes(content)
                 CType(req, HttpWebRequest).UserAgent = "ObtaFen Update"
                 req.ContentType = "application/x-www-form-urlencoded"
                 req.ContentLength = bin.Length
 
-                Dim os As Stream = req.GetRequestStream()
-                os.Write(bin, 0, bin.Length)
-                os.Close()
-
                 Try
-                    Dim response As WebResponse = req.GetResponse()
-                    rs = CType(response, HttpWebResponse).StatusDescription & vbNewLine & "Réponse : "
-                    os = response.GetResponseStream()
-                    Dim sr As StreamReader = New StreamReader(os)
-                    Dim txt As String = sr.ReadToEnd()
-                    rs &= " " & txt
-                    sr.Close()
+                    Dim os As Stream = req.GetRequestStream()
+                    os.Write(bin, 0, bin.Length)
                     os.Close()
-                    response.Close()
+
+                    Using response As WebResponse = req.GetResponse()
+                        rs = CType(response, HttpWebResponse).StatusDescription & vbNewLine & "Réponse : "
+                        os = response.GetResponseStream()
+                        Dim sr As StreamReader = New StreamReader(os)
+                        Dim txt As String = sr.ReadToEnd()
+                        rs &= " " & txt
+                        sr.Close()
+                        os.Close()
+                    End Using
                 Catch ex As Exception
                     rs = ex.Message
                 End Try
@@ -510,26 +510,30 @@ Public Class FrmVersionChecker
         Dim txt As String
         Cursor.Current = Cursors.WaitCursor
         If Not String.IsNullOrWhiteSpace(rs) Then
-            Dim LeFichier As New StreamWriter(rs, False, System.Text.Encoding.Default)
-            LeFichier.WriteLine("Analyse des versions" & ";;;;;;" & Now.ToLongDateString & " " & Now.ToShortTimeString)
-            LeFichier.WriteLine("Dossier :" & TxtFolder.Text)
-            LeFichier.WriteLine("")
-            txt = "Chemin" & ";"
-            For i As Integer = 0 To LviExeDLL.Columns.Count - 1
-                txt &= LviExeDLL.Columns(i).Text & ";"
-            Next
-            LeFichier.WriteLine(txt)
-            For i As Integer = 0 To LviExeDLL.Items.Count - 1
-                txt = ""
-                If Not IsNothing(LviExeDLL.Items(i).Group) Then
-                    txt &= LviExeDLL.Items(i).Group.Name & ";"
-                End If
-                For j As Integer = 0 To LviExeDLL.Items(i).SubItems.Count - 1
-                    txt &= LviExeDLL.Items(i).SubItems(j).Text & ";"
-                Next
-                LeFichier.WriteLine(txt)
-            Next
-            LeFichier.Close()
+            Try
+                Using LeFichier As New StreamWriter(rs, False, System.Text.Encoding.Default)
+                    LeFichier.WriteLine("Analyse des versions" & ";;;;;;" & Now.ToLongDateString & " " & Now.ToShortTimeString)
+                    LeFichier.WriteLine("Dossier :" & TxtFolder.Text)
+                    LeFichier.WriteLine("")
+                    txt = "Chemin" & ";"
+                    For i As Integer = 0 To LviExeDLL.Columns.Count - 1
+                        txt &= LviExeDLL.Columns(i).Text & ";"
+                    Next
+                    LeFichier.WriteLine(txt)
+                    For i As Integer = 0 To LviExeDLL.Items.Count - 1
+                        txt = ""
+                        If Not IsNothing(LviExeDLL.Items(i).Group) Then
+                            txt &= LviExeDLL.Items(i).Group.Name & ";"
+                        End If
+                        For j As Integer = 0 To LviExeDLL.Items(i).SubItems.Count - 1
+                            txt &= LviExeDLL.Items(i).SubItems(j).Text & ";"
+                        Next
+                        LeFichier.WriteLine(txt)
+                    Next
+                End Using
+            Catch ex As Exception
+                MsgBox("Sauvegarde impossible : " & ex.Message, MsgBoxStyle.Exclamation)
+            End Try
         End If
         Cursor.Current = Cursors.Default
     End Sub

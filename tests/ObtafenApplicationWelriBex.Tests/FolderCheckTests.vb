@@ -111,7 +111,9 @@ Public Class FolderCheckTests
                  File.Delete("export.csv")
                  form.BtnPrint.PerformClick()
                  Assert.False(File.Exists("export.csv"))
-             End Sub, "export.csv", "")
+                 form.BtnPrint.PerformClick()
+                 Assert.StartsWith("Sauvegarde impossible : ", Said.Last())
+             End Sub, "export.csv", "", Path.Combine("missing", "export.csv"), "OK")
     End Sub
 
     <Fact>

@@ -141,7 +141,7 @@ Friend Module Harness
     End Function
 
     ' Points the program's requests at a port where nothing listens: the server can't be asked.
-    Private Sub NoServer()
+    Sub NoServer()
         WebRequest.DefaultWebProxy = New WebProxy("http://127.0.0.1:" & FreePort())
     End Sub
 

@@ -44,7 +44,11 @@ Public Class UpdateServerTests
                  DoubleClick(form.LviExeDLL)
                  Assert.Equal("Mettre à jour la version WEB ?", Said(0))
                  Assert.StartsWith("Envoie : OK" & vbNewLine & "Réponse :  OK unknown.exe=3.0.0.0", Said(1))
-             End Sub, "Yes", "OK")
+                 NoServer()
+                 DoubleClick(form.LviExeDLL)
+                 Assert.StartsWith("Envoie : ", Said(3))
+                 Assert.DoesNotContain("Réponse", Said(3))
+             End Sub, "Yes", "OK", "Yes", "OK")
         Assert.Equal({"equal.exe" & vbTab & "1.2.0.0", "unknown.exe" & vbTab & "3.0.0.0"}, File.ReadAllLines(Path.Combine(central, "RentevanVersions.txt")))
     End Sub
 
