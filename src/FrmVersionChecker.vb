@@ -142,14 +142,14 @@ Public Class FrmVersionChecker
                 Try
                     If Not IsNothing(InAsm) Then
                         Try
-                            Dim ext As Reflection.ImageFileMachine
-                            Dim version As Reflection.PortableExecutableKinds
+                            Dim machine As Reflection.ImageFileMachine
+                            Dim peKind As Reflection.PortableExecutableKinds
 
-                            InAsm.ManifestModule.GetPEKind(version, ext)
+                            InAsm.ManifestModule.GetPEKind(peKind, machine)
                             If ISDebug Then
-                                LviExeDLL.Items(i).SubItems.Add(version.ToString & ", " & ext.ToString & ", Debug")
+                                LviExeDLL.Items(i).SubItems.Add(peKind.ToString & ", " & machine.ToString & ", Debug")
                             Else
-                                LviExeDLL.Items(i).SubItems.Add(version.ToString & ", " & ext.ToString)
+                                LviExeDLL.Items(i).SubItems.Add(peKind.ToString & ", " & machine.ToString)
                             End If
                         Catch ex As Exception
                             LviExeDLL.Items(i).SubItems.Add(InAsm.ImageRuntimeVersion)
