@@ -177,16 +177,16 @@ Public Class FrmVersionChecker
 
                 Try
 
-                    Dim Frameworks As String = ""
+                    Dim Dependencies As String = ""
                     If Not IsNothing(InAsm) Then
                         Dim listAssemblies() As AssemblyName = InAsm.GetReferencedAssemblies
-                        Dim FrmWorks As List(Of String) = (From r In listAssemblies Select r.Name _
+                        Dim RefNames As List(Of String) = (From r In listAssemblies Select r.Name _
                                    Distinct).ToList
-                        For Each fw As String In FrmWorks
-                            Frameworks &= fw & " ; "
+                        For Each refName As String In RefNames
+                            Dependencies &= refName & " ; "
                         Next
                     End If
-                    LviExeDLL.Items(i).SubItems.Add(Frameworks)
+                    LviExeDLL.Items(i).SubItems.Add(Dependencies)
                 Catch ex As Exception
                     LviExeDLL.Items(i).SubItems.Add("")
                 End Try
