@@ -48,7 +48,7 @@ Public Class FrmVersionChecker
         Try
             Dim fileVersionInfo As FileVersionInfo = FileVersionInfo.GetVersionInfo(fn)
 
-            ' link check with RentevanVersion.txt
+            ' link check with RentevanVersions.txt
             Dim Retour As Integer
             Dim InAsm As Assembly
             Try
